@@ -158,7 +158,7 @@ Friend Module Module1
 
             ' revert back to 2-Wire Resistance
             ' open previously closed paths and close appropriate path for Thermistor measurements
-            switch.Route.Open("3005,3911,3922")
+            switch.Route.Open("3005,3025,3911,3922")
             ' The thermistor is read as a 2-wire resistance, so the 2-wire path is closed
             ' again.
             switch.Route.Close("3005,3911")

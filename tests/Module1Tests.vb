@@ -44,6 +44,13 @@ Public Class Module1Tests
         Assert.Contains(expectedLine, Run(Bench))
     End Sub
 
+    ' a whole run opens every channel that it closed, the 4-wire sense channel too
+    <Fact>
+    Public Sub OpensEveryChannelItClosed()
+        Run(Bench)
+        Assert.Empty(Agilent.Wiring.ClosedChannels)
+    End Sub
+
     ' a failing step prints its message, skips the readings and still closes and ends
     <Fact>
     Public Sub FailurePrintsMessageAndSkipsTheRest()
