@@ -51,7 +51,7 @@ Friend Module Module1
             Dim DCvoltsMeas As Double
             ' With TriggerCount and SampleCount both 1, each Read returns one reading, so
             ' element 0 is the only value.
-            DCvoltsMeas = CDbl(DCvoltsArray(0))
+            DCvoltsMeas = DCvoltsArray(0)
             Console.WriteLine("Raw DC Volts measurement: {0} Volts", DCvoltsMeas)
 
             ' set the NullValue property to the first DC Volts measurement. Enable the null function
@@ -65,7 +65,7 @@ Friend Module Module1
             Dim DCvoltsArray2 As Double()
             DCvoltsArray2 = dmm.Measurement.Read()
             Dim DCvoltsMeas2 As Double
-            DCvoltsMeas2 = CDbl(DCvoltsArray2(0))
+            DCvoltsMeas2 = DCvoltsArray2(0)
             Console.WriteLine("DC Volts measurement after Null operation: {0} Volts", DCvoltsMeas2)
             Dim NullWentWell As Boolean
             ' The null counts as good when the nulled reading is within ±0.02 V of zero. For
